@@ -1,0 +1,1 @@
+<%@ Application Inherits="DHXSchedulerSamples.SchedulerTest.Controllers.MvcApplication" %>
