@@ -5,8 +5,9 @@ Public Class DHXScheduler
     Public LoadData, EnableDataprocessor, UpdateFields As Boolean
 
     Sub New(controller As Controller)
-        DataAction = "/" & controller.GetType().Name.Replace("Controller", "/Data")
-        SaveAction = DataAction.Replace("Data", "Save")
+        Dim path = "/" & controller.GetType().Name.Replace("Controller", "/")
+        DataAction = path & "Data"
+        SaveAction = path & "Save"
     End Sub
 
     Sub UpdateFieldsAfterSave()
