@@ -10,10 +10,10 @@ Public Class CustomFieldController
         scheduler.Lightbox.Add(New DHTMLX.Scheduler.Controls.LightboxText("text", "Description"))
 
         'custom control
-        Dim checkinList = New DHTMLX.Scheduler.Controls.LightboxCheckbox("highlighting", "Important")
-        checkinList.MapTo = "textColor"
-        checkinList.CheckedValue = "red"
-        scheduler.Lightbox.Add(checkinList)
+        Dim checkbox = New DHTMLX.Scheduler.Controls.LightboxCheckbox("highlighting", "Important")
+        checkbox.MapTo = "textColor"
+        checkbox.CheckedValue = "red"
+        scheduler.Lightbox.Add(checkbox)
 
         'data loading                    
         scheduler.LoadData = True
