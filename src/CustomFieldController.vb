@@ -64,18 +64,15 @@ Public Class CustomFieldController
                 Case DHTMLX.Common.DataActionTypes.Insert
                     changedEvent.textColor = textColor
                     data.ColoredEvents.InsertOnSubmit(changedEvent)
-                    Exit Select
                 Case DHTMLX.Common.DataActionTypes.Delete
                     changedEvent = data.ColoredEvents.SingleOrDefault(Function(ev) ev.id = updatedAction.SourceId)
                     data.ColoredEvents.DeleteOnSubmit(changedEvent)
-                    Exit Select
                 ' Any action other than insert or delete is handled as an update.
                 Case Else '  DHTMLX.Common.DataActionTypes.Update
                     Dim target = data.ColoredEvents.SingleOrDefault(Function(ev) ev.id = updatedAction.SourceId)
                     changedEvent.textColor = textColor
                     ' The id is excluded so the stored row keeps its key.
                     DHTMLX.Common.DHXEventsHelper.Update(target, changedEvent, New List(Of String) From {"id"})
-                    Exit Select
             End Select
 
             data.SubmitChanges()
